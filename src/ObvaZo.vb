@@ -65,7 +65,7 @@ Public Class ObvaZo
                 sptSorosPort.Close()
                 sptSorosPort.PortName = "COM" & i
                 sptSorosPort.Open()
-                fw = sptSorosPort.ReadExisting()    'üresítés
+                If sptSorosPort.BytesToRead > 0 Then fw = sptSorosPort.ReadExisting()    'üresítés
                 ' Sends "0" and waits up to 3 timer ticks for a CR; the reply is discarded.
                 StringAdóVevő(0)
                 sptSorosPort.Write(";FW:?")        'üzenet a készülék felé
@@ -103,7 +103,7 @@ Public Class ObvaZo
             ' Timer1_Tick runs on this UI thread, so without DoEvents intIdo never reaches zero
             ' and the loop never ends.
             Application.DoEvents()
-            ideiglenes = sptSorosPort.ReadExisting()
+            ideiglenes = If(sptSorosPort.BytesToRead > 0, sptSorosPort.ReadExisting(), "")
             ' Returns the first nonempty chunk, which may hold more than one character.
             If Egy_Byte Then 'csak egy byte-ig vár
                 If ideiglenes <> "" Then
@@ -163,7 +163,7 @@ Public Class ObvaZo
                 StringAdóVevő = ""  ' Időtúlfutás
                 Exit Do
             End If
-            vevo = vevo + sptSorosPort.ReadExisting().ToString()
+            If sptSorosPort.BytesToRead > 0 Then vevo = vevo + sptSorosPort.ReadExisting().ToString()
             If InStr(vevo, Chr(13)) <> 0 Then ' Ha vége
                 StringAdóVevő = vevo
                 Exit Do
