@@ -82,6 +82,14 @@ Public Class KészülékTests
     End Sub
 
     <Fact>
+    Public Sub StringAdóVevő_CR_ig_vár_különben_üres()
+        Készülék_indul("v5.2")
+        Kattint("ButMegnyitás", firmware)
+        Assert.Equal("", ablak.StringAdóVevő("0"))
+        Assert.StartsWith("FW:v5.2" & vbCr, ablak.StringAdóVevő(";FW:?"))
+    End Sub
+
+    <Fact>
     Public Sub Készülék_nélkül_hibaüzenet()
         Assert.Equal("Nincs a készülék csatlakoztatva", Kattint("ButMegnyitás", firmware))
         Assert.False(ablak.Controls("butTovább").Visible)
