@@ -1,7 +1,8 @@
 ' Stand-in for the device that ObvaZo updates, so that the program can be run and tested on a
 ' machine without one. It opens a pseudo-terminal, links the port name it is given (e.g. COM3)
 ' in its working directory to the slave end, and answers on the line as shared/jobs.md says.
-' Arguments: port name, firmware version (e.g. v5.2), flash size in bytes (2048), image file.
+' Arguments: port name, firmware version (e.g. v5.2), flash size in bytes (2048), image file, and
+' "nochecksum" to leave an update's checksum unanswered, as a device that stops answering does.
 Module Device
     Private Const O_RDWR As Integer = 2
     Private Const O_NOCTTY As Integer = &O400
@@ -22,6 +23,7 @@ Module Device
         Dim version As String = args(1)
         Dim flash As Integer = If(args.Length > 2, CInt(args(2)), 2048)
         Dim imageFile As String = If(args.Length > 3, args(3), "image.bin")
+        Dim answersChecksum As Boolean = args.Length < 5 OrElse args(4) <> "nochecksum"
         master = posix_openpt(O_RDWR Or O_NOCTTY)
         grantpt(master)
         unlockpt(master)
@@ -59,7 +61,7 @@ Module Device
                 Next
                 IO.File.WriteAllBytes(imageFile, image.ToArray())
                 Console.WriteLine("received " & image.Length & " bytes into " & imageFile & ", checksum " & sum)
-                Send({CByte(sum)})
+                If answersChecksum Then Send({CByte(sum)})
                 image = Nothing
             End If
         Loop
