@@ -59,8 +59,11 @@ Public Class KészülékTests
                 End If
             End Sub
         időzítő.Start()
-        CType(ablak.Controls(gomb), Button).PerformClick()
-        időzítő.Dispose()
+        Try
+            CType(ablak.Controls(gomb), Button).PerformClick()
+        Finally
+            időzítő.Dispose()
+        End Try
         Return üzenet
     End Function
 
