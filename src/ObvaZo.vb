@@ -41,6 +41,7 @@ Public Class ObvaZo
         If Csatlakozás() = False Then
             Valasz = MsgBox("Nincs a készülék csatlakoztatva", MsgBoxStyle.Critical, "Frissítés")
             PrgFrissítés.Visible = False
+            butTovább.Visible = False
             ButMegnyitás.Enabled = True
             Me.ControlBox = True
         Else

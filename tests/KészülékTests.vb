@@ -34,6 +34,13 @@ Public Class KészülékTests
         Loop
     End Sub
 
+    Private Sub Készülék_kihúz()
+        készülék.Kill()
+        készülék.WaitForExit()
+        készülék = Nothing
+        IO.File.Delete("COM3")
+    End Sub
+
     ' Clicks a button of the form; a file dialog that opens gets the file name (or Cancel when it is
     ' Nothing), and a message box that opens is closed. Returns the message box's text, if one opened.
     Private Function Kattint(ByVal gomb As String, Optional ByVal fájl As String = Nothing) As String
@@ -94,6 +101,13 @@ Public Class KészülékTests
 
     <Fact>
     Public Sub Készülék_nélkül_hibaüzenet()
+        Assert.Equal("Nincs a készülék csatlakoztatva", Kattint("ButMegnyitás", firmware))
+        Assert.False(ablak.Controls("butTovább").Visible)
+
+        ' Found once, then unplugged: Frissítés on the closed port must go.
+        Készülék_indul("v5.2")
+        Kattint("ButMegnyitás", firmware)
+        Készülék_kihúz()
         Assert.Equal("Nincs a készülék csatlakoztatva", Kattint("ButMegnyitás", firmware))
         Assert.False(ablak.Controls("butTovább").Visible)
     End Sub
