@@ -220,7 +220,11 @@ Public Class ObvaZo
                     Next
                 ElseIf indítás = Chr(10) Then              'frissítés vége, ellenőrző küldése - LF
                     sptSorosPort.Write(Chr(10))            'ENTER leütés frissítési idő vége
-                    Vevőkód = sptSorosPort.ReadByte()      'Ha sikeres a frissítés
+                    Try
+                        Vevőkód = sptSorosPort.ReadByte()      'Ha sikeres a frissítés
+                    Catch ex As TimeoutException
+                        Vevőkód = -1                           ' No checksum within ReadTimeout: failed
+                    End Try
                     If Vevőkód = ellenorző Then            ' Ha jó, akkor
                         LabNév1.BackColor = Color.Orange
                         indítás = MsgBox("A készülék frissítése sikerült", MsgBoxStyle.Information, "Frissítés")

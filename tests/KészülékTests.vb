@@ -25,8 +25,8 @@ Public Class KészülékTests
         Environment.CurrentDirectory = eredeti
     End Sub
 
-    Private Sub Készülék_indul(ByVal verzió As String)
-        készülék = Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Device.exe") & """ COM3 " & verzió & " 2048 image.bin") With {
+    Private Sub Készülék_indul(ByVal verzió As String, Optional ByVal ellenőrző As String = "")
+        készülék = Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Device.exe") & """ COM3 " & verzió & " 2048 image.bin " & ellenőrző) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = mappa})
         Dim határidő As Date = Date.Now.AddSeconds(10)
         Do Until IO.File.Exists("COM3") OrElse Date.Now > határidő
@@ -119,6 +119,13 @@ Public Class KészülékTests
         Assert.Equal("A készülék frissítése sikerült", Kattint("butTovább"))
         Assert.Equal(IO.File.ReadAllBytes(firmware).Skip(512).ToArray(), IO.File.ReadAllBytes("image.bin"))
         Assert.Equal(Color.Orange, Címke("LabNév1").BackColor)
+
+        ' No checksum within the read timeout is a failed update.
+        Készülék_kihúz()
+        Készülék_indul("v5.2", "nochecksum")
+        Kattint("ButMegnyitás", firmware)
+        Assert.StartsWith("A frissítés közben hiba történt.", Kattint("butTovább"))
+        Assert.Equal(Color.PaleGreen, Címke("LabNév1").BackColor)
     End Sub
 
     <Fact>
