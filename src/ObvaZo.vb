@@ -30,10 +30,11 @@ Public Class ObvaZo
             LabRéginév.Text = "?"
         End If
         LabNév1.BackColor = Color.PaleGreen
-        butTovább.Enabled = True
+        ' Sending starts at offset 512, so a file of 512 bytes or fewer has nothing to send.
+        butTovább.Enabled = Tárgykód.Length > 512
         PrgFrissítés.Value = 0
         ' Maximum equals the number of bytes sent, matching Value = polling_helye - 512.
-        PrgFrissítés.Maximum = Tárgykód.Length - 512
+        PrgFrissítés.Maximum = Math.Max(Tárgykód.Length - 512, 0)
         LabRéginév.Text = "?"
         Dim Valasz As String
         Me.ControlBox = False
