@@ -165,7 +165,7 @@ Public Class ObvaZo
                 StringAdóVevő = ""  ' Időtúlfutás
                 Exit Do
             End If
-            If sptSorosPort.BytesToRead > 0 Then vevo = vevo + sptSorosPort.ReadExisting().ToString()
+            If sptSorosPort.BytesToRead > 0 Then vevo = vevo + sptSorosPort.ReadExisting()
             If InStr(vevo, Chr(13)) <> 0 Then ' Ha vége
                 StringAdóVevő = vevo
                 Exit Do
