@@ -36,11 +36,10 @@ Public Class ObvaZo
         ' Maximum equals the number of bytes sent, matching Value = polling_helye - 512.
         PrgFrissítés.Maximum = Math.Max(Tárgykód.Length - 512, 0)
         LabRéginév.Text = "?"
-        Dim Valasz As String
         Me.ControlBox = False
 
         If Csatlakozás() = False Then
-            Valasz = MsgBox("Nincs a készülék csatlakoztatva", MsgBoxStyle.Critical, "Frissítés")
+            MsgBox("Nincs a készülék csatlakoztatva", MsgBoxStyle.Critical, "Frissítés")
             PrgFrissítés.Visible = False
             butTovább.Visible = False
             ButMegnyitás.Enabled = True
@@ -228,9 +227,9 @@ Public Class ObvaZo
                     End Try
                     If Vevőkód = ellenorző Then            ' Ha jó, akkor
                         LabNév1.BackColor = Color.Orange
-                        indítás = MsgBox("A készülék frissítése sikerült", MsgBoxStyle.Information, "Frissítés")
+                        MsgBox("A készülék frissítése sikerült", MsgBoxStyle.Information, "Frissítés")
                     Else
-                        indítás = MsgBox("A frissítés közben hiba történt." & Chr(13) & "Valószínűleg a készülék nem fog működni!", MsgBoxStyle.Critical, "Frissítés")
+                        MsgBox("A frissítés közben hiba történt." & Chr(13) & "Valószínűleg a készülék nem fog működni!", MsgBoxStyle.Critical, "Frissítés")
                     End If
                     Exit Do
                 End If
