@@ -31,7 +31,7 @@ Partial Class ObvaZo
         Me.LabNév = New System.Windows.Forms.Label
         Me.ButMegnyitás = New System.Windows.Forms.Button
         Me.sptSorosPort = New System.IO.Ports.SerialPort(Me.components)
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.LabRégi = New System.Windows.Forms.Label
         Me.LabRéginév = New System.Windows.Forms.Label
         Me.butTovább = New System.Windows.Forms.Button
         Me.butKilépés = New System.Windows.Forms.Button
@@ -89,16 +89,16 @@ Partial Class ObvaZo
         '
         Me.sptSorosPort.BaudRate = 19200
         '
-        'Label1
+        'LabRégi
         '
-        Me.Label1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.Label1.Location = New System.Drawing.Point(91, 100)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(108, 21)
-        Me.Label1.TabIndex = 21
-        Me.Label1.Text = "Régi Firmware:"
-        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
-        Me.Label1.Visible = False
+        Me.LabRégi.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.LabRégi.Location = New System.Drawing.Point(91, 100)
+        Me.LabRégi.Name = "LabRégi"
+        Me.LabRégi.Size = New System.Drawing.Size(108, 21)
+        Me.LabRégi.TabIndex = 21
+        Me.LabRégi.Text = "Régi Firmware:"
+        Me.LabRégi.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.LabRégi.Visible = False
         '
         'LabRéginév
         '
@@ -146,7 +146,7 @@ Partial Class ObvaZo
         Me.Controls.Add(Me.butKilépés)
         Me.Controls.Add(Me.butTovább)
         Me.Controls.Add(Me.LabRéginév)
-        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.LabRégi)
         Me.Controls.Add(Me.PrgFrissítés)
         Me.Controls.Add(Me.LabNév1)
         Me.Controls.Add(Me.LabNév)
@@ -168,7 +168,7 @@ Partial Class ObvaZo
     Friend WithEvents LabNév As System.Windows.Forms.Label
     Friend WithEvents ButMegnyitás As System.Windows.Forms.Button
     Friend WithEvents sptSorosPort As System.IO.Ports.SerialPort
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents LabRégi As System.Windows.Forms.Label
     Friend WithEvents LabRéginév As System.Windows.Forms.Label
     Friend WithEvents butTovább As System.Windows.Forms.Button
     Friend WithEvents butKilépés As System.Windows.Forms.Button

@@ -26,7 +26,7 @@ Public Class ObvaZo
             LabNév.Visible = True
             LabNév1.Visible = True
             LabRéginév.Visible = True
-            Label1.Visible = True
+            LabRégi.Visible = True
             LabRéginév.Text = "?"
         End If
         LabNév1.BackColor = Color.PaleGreen
